@@ -79,10 +79,10 @@ Public Class DalteTraLoad
                 Dim pAssemblyLocation As String = System.Reflection.Assembly.GetExecutingAssembly.Location
                 ' Strips the file name, then two folder levels. For example, C:\A\B\C\x.dll gives
                 ' C:\A\B\C, then C:\A\B, and the stored path C:\A\. The path needs at least three
-                ' backslashes, or Left gets a negative length and throws.
-                Dim sYYH As String = Left(pAssemblyLocation, pAssemblyLocation.LastIndexOf("\"))
-                Dim sYY As String = Left(sYYH, sYYH.LastIndexOf("\"))
-                Dim sTORTERIOAcadAppsPath As String = Left(sYY, sYY.LastIndexOf("\")) & "\"
+                ' directory separators, or Left gets a negative length and throws.
+                Dim sYYH As String = Left(pAssemblyLocation, pAssemblyLocation.LastIndexOf(IO.Path.DirectorySeparatorChar))
+                Dim sYY As String = Left(sYYH, sYYH.LastIndexOf(IO.Path.DirectorySeparatorChar))
+                Dim sTORTERIOAcadAppsPath As String = Left(sYY, sYY.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar
 
                 ' TORTERIOAcadAppsPath-Settings-Property setzen
                 My.Settings.TORTERIOAcadAppsPath = sTORTERIOAcadAppsPath
