@@ -96,7 +96,7 @@ Public Class F_Main
         If tempStr <> "" AndAlso tempStr <> TXT_Message.Text Then TXT_Message.Text = tempStr
     End Sub
 
-    Private Sub COMB_TrimInsideOutside_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PAN_GeomHandling.MouseLeave, PAN_BlockHandling.MouseLeave, PAN_TrimInsideOutside.MouseLeave
+    Private Sub COMB_TrimInsideOutside_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PAN_GeomHandling.MouseLeave, PAN_BlockHandling.MouseLeave, PAN_TrimInsideOutside.MouseLeave, PAN_TextHandling.MouseLeave, PAN_HatchHandling.MouseLeave
         TXT_Message.Text = ""
     End Sub
 
