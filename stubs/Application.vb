@@ -13,7 +13,6 @@ Namespace Autodesk.AutoCAD.Runtime
 
     <Flags>
     Public Enum CommandFlags
-        Modal = 0
         UsePickSet = 2
         Redraw = 4
     End Enum
@@ -22,10 +21,9 @@ Namespace Autodesk.AutoCAD.Runtime
     Public NotInheritable Class CommandMethodAttribute
         Inherits Attribute
         Public ReadOnly Property GlobalName As String
-        Public ReadOnly Property Flags As CommandFlags
 
         Public Sub New(globalName As String, flags As CommandFlags)
-            Me.GlobalName = globalName : Me.Flags = flags
+            Me.GlobalName = globalName
         End Sub
     End Class
 End Namespace
