@@ -225,7 +225,7 @@ Public Class DalteTraLoad
                                 End If
 
                                 ' --- Commit (OK)
-                                Tr.Commit()
+                                If OK Then Tr.Commit()
                             End If
 
                             ' --- ENDE Kernbereich --- Bearbeiten-Lock --- Transaktionsmodell
@@ -354,7 +354,7 @@ Public Class DalteTraLoad
 
                 Next
             Catch ex As Exception
-                ' An exception ends the loop, and erasures made so far stay in the transaction.
+                ' An exception ends the loop, and the command then aborts the erasures made so far.
                 Call MessageAdd("Fehler bei Elemente löschen", "TORTERIO.DalteTra.DalteTraLoad.DalteTraCommands.delObjs", ex, MsgTypes.Msg_All, False)
                 OK = False
             End Try

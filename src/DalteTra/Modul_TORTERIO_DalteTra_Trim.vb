@@ -57,7 +57,7 @@ Partial Public Class DalteTraLoad
                     If pErase Then getObjectByObjectID(TrAct, bObject.ObjectId, OpenMode.ForWrite).Erase()
                 Next
             Catch ex As Exception
-                ' An exception ends the loop, and the changes made so far stay in the transaction.
+                ' An exception ends the loop, and the command then aborts the changes made so far.
                 Call MessageAdd("Fehler bei Elemente stutzen", "TORTERIO.DalteTra.DalteTraLoad.DalteTraCommands.trimObjs", ex, MsgTypes.Msg_All, False)
                 OK = False
             End Try
