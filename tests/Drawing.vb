@@ -50,9 +50,9 @@ Friend Module Drawing
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
             Dim space As BlockTableRecord = CType(tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForRead), BlockTableRecord)
             For Each id As ObjectId In space
-                Dim pts As New Point3dCollection
-                CType(tr.GetObject(id, OpenMode.ForRead), Entity).GetStretchPoints(pts)
-                found.Add(tr.GetObject(id, OpenMode.ForRead).GetType().Name & String.Concat(pts.Select(Function(p) $" {p.X},{p.Y}")))
+                Dim e As Entity = CType(tr.GetObject(id, OpenMode.ForRead), Entity), pts As New Point3dCollection
+                e.GetStretchPoints(pts)
+                found.Add(e.GetType().Name & String.Concat(pts.Select(Function(p) $" {p.X},{p.Y}")))
             Next
         End Using
         found.Sort(StringComparer.Ordinal)
