@@ -80,9 +80,9 @@ Public Class DalteTraLoad
                 ' Strips the file name, then two folder levels. For example, C:\A\B\C\x.dll gives
                 ' C:\A\B\C, then C:\A\B, and the stored path C:\A\. The path needs at least three
                 ' directory separators, or Left gets a negative length and throws.
-                Dim sYYH As String = Left(pAssemblyLocation, pAssemblyLocation.LastIndexOf(IO.Path.DirectorySeparatorChar))
-                Dim sYY As String = Left(sYYH, sYYH.LastIndexOf(IO.Path.DirectorySeparatorChar))
-                Dim sTORTERIOAcadAppsPath As String = Left(sYY, sYY.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar
+                Dim sAssemblyFolder As String = Left(pAssemblyLocation, pAssemblyLocation.LastIndexOf(IO.Path.DirectorySeparatorChar))
+                Dim sAssemblyParentFolder As String = Left(sAssemblyFolder, sAssemblyFolder.LastIndexOf(IO.Path.DirectorySeparatorChar))
+                Dim sTORTERIOAcadAppsPath As String = Left(sAssemblyParentFolder, sAssemblyParentFolder.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar
 
                 ' TORTERIOAcadAppsPath-Settings-Property setzen
                 My.Settings.TORTERIOAcadAppsPath = sTORTERIOAcadAppsPath
