@@ -205,23 +205,23 @@ Public Class DalteTraLoad
 
                             ' --- Ermittle zu stutzende Objekte
                             Dim pObjColl As DBObjectCollection
-                            Dim pRectObjColl As DBObjectCollection
+                            Dim pCrossingObjColl As DBObjectCollection
                             If OK Then
                                 ' Objects are opened for read here; delObjs reopens each one for
                                 ' write before erasing.
                                 pObjColl = SelectionSet_to_DBObjectCollection(pSelSet_toTrim, Tr, OpenMode.ForRead)
                                 ' This returns an empty collection for an open boundary, so
                                 ' nothing is trimmed in that case.
-                                pRectObjColl = getObjsIntersecting(pObjColl, pTrimCurve)
+                                pCrossingObjColl = getObjsIntersecting(pObjColl, pTrimCurve)
 
                                 ' --- Stutzen
-                                If Not pRectObjColl Is Nothing AndAlso pRectObjColl.Count > 0 Then OK = trimObjs(Tr, pRectObjColl, pTrimCurve_Poly, fMain.CutInside, fMain.BlockHandling, fMain.TextHandling, fMain.HatchHandling)
+                                If Not pCrossingObjColl Is Nothing AndAlso pCrossingObjColl.Count > 0 Then OK = trimObjs(Tr, pCrossingObjColl, pTrimCurve_Poly, fMain.CutInside, fMain.BlockHandling, fMain.TextHandling, fMain.HatchHandling)
 
                                 ' --- Bereinigen der Zielobj-SelectionSet
                                 If OK AndAlso fMain.GeometryHandling = 0 AndAlso Not pObjColl Is Nothing AndAlso pObjColl.Count > 0 Then
                                     ' This runs only for GeometryHandling 0, and after trimming,
                                     ' so objects that were trimmed or erased there are skipped.
-                                    OK = delObjs(Tr, pObjColl, pRectObjColl, pTrimCurve, pTrimCurve_Poly, fMain.CutInside)
+                                    OK = delObjs(Tr, pObjColl, pCrossingObjColl, pTrimCurve, pTrimCurve_Poly, fMain.CutInside)
                                 End If
 
                                 ' --- Commit (OK)
@@ -309,16 +309,16 @@ Public Class DalteTraLoad
         ''' Erases untrimmed objects that lie wholly on the cut side, judged by a single base point
         ''' per object.
         ''' </summary>
-        Private Shared Function delObjs(ByRef TrAct As Transaction, ByRef Objs As DBObjectCollection, ByRef CuttingObjs As DBObjectCollection, _
+        Private Shared Function delObjs(ByRef TrAct As Transaction, ByRef Objs As DBObjectCollection, ByRef CrossingObjs As DBObjectCollection, _
                                         ByRef CutCurve As Autodesk.AutoCAD.DatabaseServices.Curve, ByRef CutPoly As MPolygon, ByVal CutInside As Boolean) As Boolean
 
             Dim OK As Boolean = True
             Try
-                If CuttingObjs Is Nothing Then CuttingObjs = New DBObjectCollection()
+                If CrossingObjs Is Nothing Then CrossingObjs = New DBObjectCollection()
                 For Each bObject As Entity In Objs
                     ' Skips objects already erased, the boundary itself and the objects handed to
                     ' trimObjs.
-                    If bObject.IsErased = False AndAlso (Not bObject.Handle.Value = CutCurve.Handle.Value AndAlso Not CuttingObjs.Contains(bObject)) Then
+                    If bObject.IsErased = False AndAlso (Not bObject.Handle.Value = CutCurve.Handle.Value AndAlso Not CrossingObjs.Contains(bObject)) Then
                         Dim pBasePt As Point3d = Point3d.Origin
                         Dim sObjTyp As String = bObject.GetType().ToString
                         If sObjTyp = GetType(Autodesk.AutoCAD.DatabaseServices.BlockReference).ToString Then
@@ -341,12 +341,12 @@ Public Class DalteTraLoad
                         If pBasePt <> Point3d.Origin Then
                             ' A non-empty loop list means the point lies inside the boundary,
                             ' within a tolerance of 0.0001.
-                            Dim pFirstEl As IntegerCollection = CutPoly.IsPointInsideMPolygon(pBasePt, 0.0001)
+                            Dim pInsideLoops As IntegerCollection = CutPoly.IsPointInsideMPolygon(pBasePt, 0.0001)
                             ' When cutting inside, objects inside are erased; when cutting
                             ' outside, the objects outside are erased.
-                            If Not pFirstEl Is Nothing AndAlso pFirstEl.Count > 0 AndAlso CutInside Then
+                            If Not pInsideLoops Is Nothing AndAlso pInsideLoops.Count > 0 AndAlso CutInside Then
                                 getObjectByObjectID(TrAct, bObject.ObjectId, OpenMode.ForWrite).Erase()
-                            ElseIf (pFirstEl Is Nothing OrElse pFirstEl.Count = 0) AndAlso Not CutInside Then
+                            ElseIf (pInsideLoops Is Nothing OrElse pInsideLoops.Count = 0) AndAlso Not CutInside Then
                                 getObjectByObjectID(TrAct, bObject.ObjectId, OpenMode.ForWrite).Erase()
                             End If
                         End If

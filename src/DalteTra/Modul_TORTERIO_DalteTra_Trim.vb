@@ -66,8 +66,8 @@ Partial Public Class DalteTraLoad
 
         ' A point lies inside when the MPolygon names a loop that holds it, within a tolerance of 0.0001.
         Private Shared Function isOnCutSide(ByRef CutPoly As MPolygon, ByVal Pt As Point3d, ByVal CutInside As Boolean) As Boolean
-            Dim pFirstEl As IntegerCollection = CutPoly.IsPointInsideMPolygon(Pt, 0.0001)
-            Return (Not pFirstEl Is Nothing AndAlso pFirstEl.Count > 0) = CutInside
+            Dim pInsideLoops As IntegerCollection = CutPoly.IsPointInsideMPolygon(Pt, 0.0001)
+            Return (Not pInsideLoops Is Nothing AndAlso pInsideLoops.Count > 0) = CutInside
         End Function
 
     End Class
