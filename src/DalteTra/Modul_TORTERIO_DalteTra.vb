@@ -131,7 +131,7 @@ Public Class DalteTraLoad
         <CommandMethod("DalteTra", _
         CommandFlags.UsePickSet Or CommandFlags.Redraw)> _
         Public Shared Sub DalteTra()
-            Dim lngAcK_Err As Long = MessagesLastID(MsgTypes.Msg_All)
+            Dim lngErrID As Long = MessagesLastID(MsgTypes.Msg_All)
             Dim fMain As F_Main = Nothing
             Dim AcadDoc As Document = Nothing
             Dim myDocLock As DocumentLock = Nothing
@@ -252,7 +252,7 @@ Public Class DalteTraLoad
             End Try
 
             ' --- Fehler anzeigen
-            If MessagesErrOccured(lngAcK_Err) Then Call MessagesShow(lngAcK_Err, MsgTypes.Msg_All, Nothing)
+            If MessagesErrOccured(lngErrID) Then Call MessagesShow(lngErrID, MsgTypes.Msg_All, Nothing)
 
         End Sub
 
