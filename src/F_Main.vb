@@ -79,24 +79,24 @@ Public Class F_Main
     ''' This is raised on MouseMove. The text is only replaced when it changes, so moving over the
     ''' same box does not rewrite the hint.
     ''' </summary>
-    Private Sub COMB_TrimInsideOutside_MouseEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles COMB_BlockHandling.MouseMove, COMB_GeomHandling.MouseMove, COMB_TextHandling.MouseMove, COMB_HatchHandling.MouseMove, COMB_TrimInsideOutside.MouseMove
-        Dim tempStr As String = ""
+    Private Sub COMB_Handling_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles COMB_BlockHandling.MouseMove, COMB_GeomHandling.MouseMove, COMB_TextHandling.MouseMove, COMB_HatchHandling.MouseMove, COMB_TrimInsideOutside.MouseMove
+        Dim sHint As String = ""
         Select Case DirectCast(sender, Control).Name
             Case COMB_TrimInsideOutside.Name
-                tempStr = "Hier kann ausgewählt werden, ob die Elemente innerhalb oder ausserhalb der gezeigten (geschlossenen) Polylinie gestutzt/getrimt werden sollen."
+                sHint = "Hier kann ausgewählt werden, ob die Elemente innerhalb oder ausserhalb der gezeigten (geschlossenen) Polylinie gestutzt/getrimt werden sollen."
             Case COMB_BlockHandling.Name
-                tempStr = "Blöcke, welche die Trimgrenze überschneiden, können von Einfügepunkt abhängig gemacht bzw. grundsätzlich gelöscht oder beibehalten werden."
+                sHint = "Blöcke, welche die Trimgrenze überschneiden, können von Einfügepunkt abhängig gemacht bzw. grundsätzlich gelöscht oder beibehalten werden."
             Case COMB_GeomHandling.Name
-                tempStr = "Geometrie, die nicht geschnitten wird, aber im Trim-Bereich liegt, kann gelöscht oder beibehalten werden."
+                sHint = "Geometrie, die nicht geschnitten wird, aber im Trim-Bereich liegt, kann gelöscht oder beibehalten werden."
             Case COMB_TextHandling.Name
-                tempStr = "Texte, welche die Trimgrenze überschneiden, können vom Einfügepunkt, vom geometrischen Mittelpunkt abhängig gemacht werden bzw. grundsätzlich gelöscht oder beibehalten werden."
+                sHint = "Texte, welche die Trimgrenze überschneiden, können vom Einfügepunkt, vom geometrischen Mittelpunkt abhängig gemacht werden bzw. grundsätzlich gelöscht oder beibehalten werden."
             Case COMB_HatchHandling.Name
-                tempStr = "Schraffur, welche die Trimgrenze überschneiden, können gelöscht oder beibehalten werden."
+                sHint = "Schraffur, welche die Trimgrenze überschneiden, können gelöscht oder beibehalten werden."
         End Select
-        If tempStr <> "" AndAlso tempStr <> TXT_Message.Text Then TXT_Message.Text = tempStr
+        If sHint <> "" AndAlso sHint <> TXT_Message.Text Then TXT_Message.Text = sHint
     End Sub
 
-    Private Sub COMB_TrimInsideOutside_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PAN_GeomHandling.MouseLeave, PAN_BlockHandling.MouseLeave, PAN_TrimInsideOutside.MouseLeave, PAN_TextHandling.MouseLeave, PAN_HatchHandling.MouseLeave
+    Private Sub PAN_Handling_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PAN_GeomHandling.MouseLeave, PAN_BlockHandling.MouseLeave, PAN_TrimInsideOutside.MouseLeave, PAN_TextHandling.MouseLeave, PAN_HatchHandling.MouseLeave
         TXT_Message.Text = ""
     End Sub
 
